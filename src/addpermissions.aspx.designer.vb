@@ -1,4 +1,4 @@
-Partial Class admin_privilegedaccounts_addpermissions
+Partial Public Class admin_privilegedaccounts_addpermissions
 
     '''<summary>
     '''litHead control.
