@@ -45,18 +45,18 @@ Public Class AddPermissionsTests
 
     <Fact>
     Public Sub OpeningThePage_SendsToSignIn_TurnsAwayNonAdministrators_ListsSites()
+        Query("INSERT INTO SiteLocations (SiteLocation) VALUES ('Zurich'), ('Berlin')")
         browser.Open("/addpermissions.aspx")
         Assert.Equal("/signin.axd?ReturnUrl=%2faddpermissions.aspx", browser.Url)
+        browser.Open(browser.Url, "UserID=admin")
+        Assert.Equal("/addpermissions.aspx", browser.Url)
+        Assert.Equal({"Internal", "Berlin", "Zurich"}, browser.Items("Sites"))
+        Assert.Contains("disabled=", browser.Tag("Sites"))
 
+        browser = New Browser
         SignIn("bob")
         browser.Open("/addpermissions.aspx")
         Assert.Equal("/error/nonsecurityadmin.aspx", browser.Url)
-
-        Query("INSERT INTO SiteLocations (SiteLocation) VALUES ('Zurich'), ('Berlin')")
-        browser = New Browser
-        OpenPage()
-        Assert.Equal({"Internal", "Berlin", "Zurich"}, browser.Items("Sites"))
-        Assert.Contains("disabled=", browser.Tag("Sites"))
     End Sub
 
     <Fact>
@@ -102,9 +102,10 @@ Public Class AddPermissionsTests
     Public Sub Granting_MovesSelectedResultsSorted_AllUsersStandsAlone()
         OpenPage()
         Search("*")
+        Grant("Bob Brown")
         Grant("Ann Smith", "Andy Jones")
-        Assert.Equal({"Andy Jones", "Ann Smith"}, browser.Items("PermissionsListBox"))
-        Assert.Equal({AllUsers, "Bob Brown", "Security Administrator"}, browser.Items("SearchResultsListBox"))
+        Assert.Equal({"Andy Jones", "Ann Smith", "Bob Brown"}, browser.Items("PermissionsListBox"))
+        Assert.Equal({AllUsers, "Security Administrator"}, browser.Items("SearchResultsListBox"))
 
         Grant(AllUsers)
         Assert.Equal({AllUsers}, browser.Items("PermissionsListBox"))
