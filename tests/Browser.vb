@@ -28,15 +28,16 @@ Public Class Browser
             Html = reader.ReadToEnd()
         End Using
         Form = New NameValueCollection
-        For Each m As Match In Regex.Matches(Html, "<input ([^>]*)>")
+        For Each m As Match In Regex.Matches(Html, "<input [^>]*>")
             Dim strType As String = Attribute(m.Value, "type")
             If Not m.Value.Contains("disabled=") AndAlso strType <> "submit" AndAlso strType <> "image" AndAlso (strType <> "radio" OrElse m.Value.Contains("checked=")) Then
                 Form.Add(Attribute(m.Value, "name"), Attribute(m.Value, "value"))
             End If
         Next
-        For Each m As Match In Regex.Matches(Html, "<select [^>]*>.*?</select>", RegexOptions.Singleline)
+        For Each m As Match In Regex.Matches(Html, "(<select [^>]*>).*?</select>", RegexOptions.Singleline)
+            If m.Groups(1).Value.Contains("disabled=") Then Continue For
             For Each o As Match In Regex.Matches(m.Value, "<option [^>]*selected=[^>]*>")
-                If Not m.Value.Contains("disabled=") Then Form.Add(Attribute(m.Value, "name"), Attribute(o.Value, "value"))
+                Form.Add(Attribute(m.Groups(1).Value, "name"), Attribute(o.Value, "value"))
             Next
         Next
     End Sub
