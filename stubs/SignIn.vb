@@ -1,5 +1,7 @@
 ' Stand-in for the program's sign-in service and login page, which are not part of this code: a
-' known, enabled User ID is all it asks for. It fills the session that the pages read.
+' known, enabled User ID is all it asks for. It fills the session that the pages read and, as the
+' program's account list would before the add page opens, a new session starts on the first
+' privileged account.
 Imports Passwordstate
 
 Public Class SignInHandler
@@ -25,6 +27,13 @@ Public Class SignInHandler
                 context.Session("UserCultureInfo") = dt.Rows(0)("UserCultureInfo").ToString
                 context.Session("CultureInfo") = ConfigurationManager.AppSettings("CultureInfo")
                 context.Session("PassiveNode") = CBool(ConfigurationManager.AppSettings("PassiveNode"))
+
+                Dim dtAccount As DataTable = Database.Execute("SELECT PrivilegedAccountID, Description FROM PrivilegedAccounts ORDER BY PrivilegedAccountID LIMIT 1")
+                If dtAccount.Rows.Count > 0 Then
+                    context.Session("PrivilegedAccountID") = dtAccount.Rows(0)("PrivilegedAccountID")
+                    context.Session("CredentialDescription") = dtAccount.Rows(0)("Description").ToString
+                End If
+
                 context.Response.Redirect(context.Request.QueryString("ReturnUrl"))
             End If
 

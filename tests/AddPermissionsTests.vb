@@ -144,7 +144,8 @@ Public Class AddPermissionsTests
     <Fact>
     Public Sub Saving_AddsNewPermissionsThatNeverExpire_SkipsThoseHeld_ShowsThemOnPermissionsPage()
         Query("INSERT INTO PrivilegedAccountPermissions (PrivilegedAccountID, SecurityGroupID, UserID, ModifiedBy) VALUES (1, 1, '', 'admin')")
-        OpenPage()
+        browser.Open("/addpermissions.aspx")
+        browser.Open(browser.Url, "UserID=admin")
         Assert.Equal({"Admins AD"}, browser.Items("PermissionsListBox"))
         Search("ann")
         Grant("Ann Smith")
