@@ -417,21 +417,21 @@ Partial Class admin_privilegedaccounts_addpermissions
 
     End Sub
 
-    Protected Function ListBoxContains(ByVal myRadListBox As Telerik.Web.UI.RadListBox, ByVal intValue As String) As Boolean
+    Protected Function ListBoxContains(ByVal myRadListBox As Telerik.Web.UI.RadListBox, ByVal strValue As String) As Boolean
 
-        Dim showbuttons As Boolean = False
+        Dim blnContains As Boolean = False
         Dim counter As Integer = 0
 
         For counter = 0 To myRadListBox.Items.Count - 1
 
             ' Values are compared as strings across the whole list, and any match returns True.
-            If myRadListBox.Items(counter).Value = intValue Then
-                showbuttons = True
+            If myRadListBox.Items(counter).Value = strValue Then
+                blnContains = True
             End If
 
         Next
 
-        Return showbuttons
+        Return blnContains
 
     End Function
 
