@@ -365,7 +365,7 @@ Partial Class admin_privilegedaccounts_addpermissions
         Dim strTimeExpiryValue As String = TimeBasedRadioList.SelectedValue
         ' Both expiry branches turn a Date into text in the current culture. Any other choice,
         ' including Expires_Never, leaves this as the empty string it starts with.
-        Dim dtTimeExpiryDateTime As String = ""
+        Dim strTimeExpiryDateTime As String = ""
 
         Select Case strTimeExpiryValue
 
@@ -374,14 +374,14 @@ Partial Class admin_privilegedaccounts_addpermissions
                 ' months). For example, 1 day, 2 hours and 30 minutes from 10:00 gives 12:30 on
                 ' the next day. Each box must hold a whole number, or CInt throws before any
                 ' permission is saved.
-                dtTimeExpiryDateTime = DateAdd("d", CInt(TBA_Expires_In_Days.Text), Common.GetCurrentDateTime)
-                dtTimeExpiryDateTime = DateAdd("h", CInt(TBA_Expires_In_Hours.Text), dtTimeExpiryDateTime)
-                dtTimeExpiryDateTime = DateAdd("n", CInt(TBA_Expires_In_Minutes.Text), dtTimeExpiryDateTime)
+                strTimeExpiryDateTime = DateAdd("d", CInt(TBA_Expires_In_Days.Text), Common.GetCurrentDateTime)
+                strTimeExpiryDateTime = DateAdd("h", CInt(TBA_Expires_In_Hours.Text), strTimeExpiryDateTime)
+                strTimeExpiryDateTime = DateAdd("n", CInt(TBA_Expires_In_Minutes.Text), strTimeExpiryDateTime)
             Case "Expires_At"
                 ' The date comes from the date picker and the hour and minute from the time
                 ' picker, and seconds are always set to zero. A picked time of 14:05:37 becomes
                 ' "14:5:00", which CDate reads as 14:05:00.
-                dtTimeExpiryDateTime = CDate(CStr(TBA_Expires_At_Date.SelectedDate) & " " & Hour(TBA_Expires_At_Time.SelectedDate) & ":" & Minute(TBA_Expires_At_Time.SelectedDate) & ":00")
+                strTimeExpiryDateTime = CDate(CStr(TBA_Expires_At_Date.SelectedDate) & " " & Hour(TBA_Expires_At_Time.SelectedDate) & ":" & Minute(TBA_Expires_At_Time.SelectedDate) & ":00")
             Case Else
 
 
@@ -401,11 +401,11 @@ Partial Class admin_privilegedaccounts_addpermissions
                 ' blank group and person names.
                 If PermissionsListBox.Items(i).Attributes("SecurityGroupID").ToString = "0" And PermissionsListBox.Items(i).Attributes("UserID").ToString = "0" Then
 
-                    PrivilegedAccount.AddPrivilegedAccountsPermissions(Session("PrivilegedAccountID"), PermissionsListBox.Items(i).Attributes("SecurityGroupID").ToString, PermissionsListBox.Items(i).Attributes("UserID").ToString, strModifiedBy, strCredentialDescription, "", "", "", dtTimeExpiryDateTime)
+                    PrivilegedAccount.AddPrivilegedAccountsPermissions(Session("PrivilegedAccountID"), PermissionsListBox.Items(i).Attributes("SecurityGroupID").ToString, PermissionsListBox.Items(i).Attributes("UserID").ToString, strModifiedBy, strCredentialDescription, "", "", "", strTimeExpiryDateTime)
 
                 Else
 
-                    PrivilegedAccount.AddPrivilegedAccountsPermissions(Session("PrivilegedAccountID"), PermissionsListBox.Items(i).Attributes("SecurityGroupID").ToString, PermissionsListBox.Items(i).Attributes("UserID").ToString, strModifiedBy, strCredentialDescription, PermissionsListBox.Items(i).Attributes("SecurityGroupName").ToString, PermissionsListBox.Items(i).Attributes("FirstName").ToString, PermissionsListBox.Items(i).Attributes("Surname").ToString, dtTimeExpiryDateTime)
+                    PrivilegedAccount.AddPrivilegedAccountsPermissions(Session("PrivilegedAccountID"), PermissionsListBox.Items(i).Attributes("SecurityGroupID").ToString, PermissionsListBox.Items(i).Attributes("UserID").ToString, strModifiedBy, strCredentialDescription, PermissionsListBox.Items(i).Attributes("SecurityGroupName").ToString, PermissionsListBox.Items(i).Attributes("FirstName").ToString, PermissionsListBox.Items(i).Attributes("Surname").ToString, strTimeExpiryDateTime)
 
                 End If
 
